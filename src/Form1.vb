@@ -47,7 +47,7 @@ Public Class Form1
 
             Dim Length_2 As Integer = CInt(Response_2.ContentLength)
 
-            Dim Bytes_2(Length_2) As Byte
+            Dim Bytes_2(Length_2 - 1) As Byte
 
             For i As Integer = 0 To Length_2 - 1
 
