@@ -103,7 +103,14 @@ Namespace Mono.WebKit
                 End If
             End Using
             Images = sources.ConvertAll(Function(s) New Engine(GetType(IElement), s).GetTransparentProxy())
-            Host.BeginInvoke(Sub() Finished(GetTransparentProxy(), New LoadFinishedEventArgs(Url)))
+            ' Mono drops what a BeginInvoke callback throws; the form's faults go where Windows Forms sends them.
+            Host.BeginInvoke(Sub()
+                                 Try
+                                     Finished(GetTransparentProxy(), New LoadFinishedEventArgs(Url))
+                                 Catch ex As System.Exception
+                                     Application.OnThreadException(ex)
+                                 End Try
+                             End Sub)
         End Sub
 
     End Class
