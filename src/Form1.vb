@@ -47,6 +47,15 @@ Public Class Form1
 
             Dim Length_2 As Integer = CInt(Response_2.ContentLength)
 
+            ' A server that sends no length (a chunked answer) gives -1: take the whole answer first.
+            If Length_2 < 0 Then
+                Dim Memory_2 As New IO.MemoryStream
+                Stream_2.CopyTo(Memory_2)
+                Memory_2.Position = 0
+                Stream_2 = Memory_2
+                Length_2 = CInt(Memory_2.Length)
+            End If
+
             Dim Bytes_2(Length_2 - 1) As Byte
 
             For i As Integer = 0 To Length_2 - 1
@@ -57,6 +66,8 @@ Public Class Form1
                 Application.DoEvents()
 
             Next
+
+            Response_2.Close()
 
             ' The downloaded_images folder must already exist beside the program, or File.Create
             ' throws; saving the same user name again overwrites the earlier file.

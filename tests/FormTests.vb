@@ -87,8 +87,11 @@ Public Class FormTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub StartSavesTheServedPicture()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub StartSavesTheServedPicture(lengthUnsent As Boolean)
+        Graph.Graph.LengthUnsent = lengthUnsent
         Dim saved = IO.Path.Combine(Application.StartupPath, "downloaded_images", "alice.jpg")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(saved))
         IO.File.Delete(saved)
@@ -103,6 +106,7 @@ Public Class FormTests
                 Thread.Sleep(10)
             Loop
             RemoveHandler Application.ThreadException, caught
+            Graph.Graph.LengthUnsent = False
             ' Opening the folder needs a Mono that can open one: Mono 6.8 throws Win32Exception there.
             If fault IsNot Nothing Then Assert.IsType(Of Win32Exception)(fault)
             Assert.Equal("Done!", form.Text)

@@ -11,6 +11,9 @@ Imports System.Text.RegularExpressions
 
 Public Module Graph
 
+    ' Set by a test's own call: answer without Content-Length, as a streaming server does.
+    Public LengthUnsent As Boolean
+
     Public Sub Main(args As String())
         Dim listener As New TcpListener(IPAddress.Loopback, CInt(args(0)))
         listener.Start()
@@ -23,7 +26,7 @@ Public Module Graph
                 Dim picture = Regex.Match(target.AbsolutePath & target.Query, "^/([^/]+)/picture\?width=(\d+)&height=(\d+)$")
                 Dim body = If(picture.Success, Draw(Uri.UnescapeDataString(picture.Groups(1).Value), CInt(picture.Groups(2).Value), CInt(picture.Groups(3).Value)), New Byte() {})
                 Dim head = Encoding.ASCII.GetBytes(If(picture.Success, "HTTP/1.1 200 OK", "HTTP/1.1 404 Not Found") & vbCrLf &
-                    "Content-Type: image/jpeg" & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                    "Content-Type: image/jpeg" & vbCrLf & If(LengthUnsent, "", "Content-Length: " & body.Length & vbCrLf) & "Connection: close" & vbCrLf & vbCrLf)
                 stream.Write(head, 0, head.Length)
                 stream.Write(body, 0, body.Length)
             End Using
