@@ -26,17 +26,13 @@ Public Class Form1
 
 
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
-        Dim FB_Pic_URL As String = WebBrowser1.Url.AbsoluteUri
-
         WebBrowser1.Document.BackColor = Color.WhiteSmoke
 
         Dim Collection1 As HtmlElementCollection = WebBrowser1.Document.GetElementsByTagName("img")
 
-        Dim Collection1_Int As Integer = Collection1.Count
-
         For Each Element As HtmlElement In Collection1
 
-            Dim src As String = Element.GetAttribute("src").ToString
+            Dim src As String = Element.GetAttribute("src")
 
 
             Dim Request_2 As Net.WebRequest = Net.WebRequest.Create(src)
