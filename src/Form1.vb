@@ -28,48 +28,48 @@ Public Class Form1
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         WebBrowser1.Document.BackColor = Color.WhiteSmoke
 
-        Dim Collection1 As HtmlElementCollection = WebBrowser1.Document.GetElementsByTagName("img")
+        Dim Images As HtmlElementCollection = WebBrowser1.Document.GetElementsByTagName("img")
 
-        For Each Element As HtmlElement In Collection1
+        For Each Element As HtmlElement In Images
 
             Dim src As String = Element.GetAttribute("src")
 
 
-            Dim Request_2 As Net.WebRequest = Net.WebRequest.Create(src)
+            Dim Request As Net.WebRequest = Net.WebRequest.Create(src)
 
-            Dim Response_2 As Net.HttpWebResponse = Request_2.GetResponse
+            Dim Response As Net.HttpWebResponse = Request.GetResponse
 
-            Dim Stream_2 As IO.Stream = Response_2.GetResponseStream
+            Dim ResponseStream As IO.Stream = Response.GetResponseStream
 
-            Dim Length_2 As Integer = CInt(Response_2.ContentLength)
+            Dim Length As Integer = CInt(Response.ContentLength)
 
             ' A server that sends no length (a chunked answer) gives -1: take the whole answer first.
-            If Length_2 < 0 Then
-                Dim Memory_2 As New IO.MemoryStream
-                Stream_2.CopyTo(Memory_2)
-                Memory_2.Position = 0
-                Stream_2 = Memory_2
-                Length_2 = CInt(Memory_2.Length)
+            If Length < 0 Then
+                Dim Buffered As New IO.MemoryStream
+                ResponseStream.CopyTo(Buffered)
+                Buffered.Position = 0
+                ResponseStream = Buffered
+                Length = CInt(Buffered.Length)
             End If
 
-            Dim Bytes_2(Length_2 - 1) As Byte
+            Dim Bytes(Length - 1) As Byte
 
-            For i As Integer = 0 To Length_2 - 1
+            For i As Integer = 0 To Length - 1
 
-                Bytes_2(i) = Stream_2.ReadByte
+                Bytes(i) = ResponseStream.ReadByte
 
                 ' DoEvents keeps the window repainting during the byte-by-byte read.
                 Application.DoEvents()
 
             Next
 
-            Response_2.Close()
+            Response.Close()
 
             ' The downloaded_images folder must already exist beside the program, or File.Create
             ' throws; saving the same user name again overwrites the earlier file.
-            Using Writer_2 As IO.Stream = IO.File.Create(Application.StartupPath & "\downloaded_images\" & TextBox1.Text & ".jpg")
+            Using PictureFile As IO.Stream = IO.File.Create(Application.StartupPath & "\downloaded_images\" & TextBox1.Text & ".jpg")
 
-                Writer_2.Write(Bytes_2, 0, Bytes_2.Length)
+                PictureFile.Write(Bytes, 0, Bytes.Length)
                 Me.Text = "Done!"
 
                 TextBox1.Enabled = True
