@@ -67,8 +67,6 @@ Namespace Mono.WebKit
                     result = GetTransparentProxy()
                 Case "get_Document"
                     If Url IsNot Nothing Then result = GetTransparentProxy()
-                Case "get_Url"
-                    result = Url
                 Case "Go"
                     Go(CStr([call].Args(0)))
                 Case "GetElementsByTagName"
